@@ -1,0 +1,366 @@
+Public Class Form1
+    Private Desktop As String = My.Computer.FileSystem.SpecialDirectories.Desktop
+    Private Username As String = Environment.UserName()
+    ''' <summary>
+    ''' Step counter shared by all seven workers. Each ProgressChanged handler divides it by its own
+    ''' step count, so two workers running at once mix their counts on the one bar.
+    ''' </summary>
+    Private P As Integer
+    ''' <summary>
+    ''' RunWorkerAsync throws InvalidOperationException if this worker is still busy, so a second
+    ''' click before it finishes fails.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        BackgroundWorker1.RunWorkerAsync()
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        BackgroundWorker2.RunWorkerAsync()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        BackgroundWorker3.RunWorkerAsync()
+
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        BackgroundWorker4.RunWorkerAsync()
+
+
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        BackgroundWorker5.RunWorkerAsync()
+
+    End Sub
+
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        BackgroundWorker6.RunWorkerAsync()
+
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        BackgroundWorker7.RunWorkerAsync()
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads the field P when the handler runs, not e.ProgressPercentage. The divisor must equal
+    ''' the highest P this worker reaches so Value stays within the bar's default 0 to 100. Here P
+    ''' ends at 2, giving 50 then 100.
+    ''' </summary>
+    Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 2))
+    End Sub
+
+    ''' <summary>
+    ''' P climbs to 12 in BackgroundWorker2_DoWork, so each step adds about 8; P = 1 shows 8 and P =
+    ''' 9 shows 75.
+    ''' </summary>
+    Private Sub BackgroundWorker2_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker2.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 12))
+    End Sub
+
+    ''' <summary>
+    ''' Each rollback worker reaches P = 4, giving 25, 50, 75 and 100.
+    ''' </summary>
+    Private Sub BackgroundWorker3_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker3.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 4))
+    End Sub
+
+    Private Sub BackgroundWorker4_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker4.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 4))
+    End Sub
+
+    Private Sub BackgroundWorker5_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker5.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 4))
+    End Sub
+
+    Private Sub BackgroundWorker6_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker6.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 4))
+    End Sub
+
+    Private Sub BackgroundWorker7_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker7.ProgressChanged
+        ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 4))
+    End Sub
+
+    ''' <summary>
+    ''' Copies the whole .minecraft folder to MCBackup on the desktop after closing the game. Any
+    ''' answer other than No proceeds.
+    ''' </summary>
+    Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
+        If MessageBox.Show("This action will backup all your .minecraft data to your desktop in a folder named MCBackup. Are you sure you wish to continue?", "Backup Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            ' Controls belong to the UI thread, so the worker changes the label through Invoke.
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker1.ReportProgress(P)
+            ' The game runs as javaw. Every process by that name is killed, not only the game,
+            ' before its folder is touched.
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Backing up .minecraft")
+            P = P + 1
+            BackgroundWorker1.ReportProgress(P)
+            ' Overwrite is True, so repeated backups merge into the same MCBackup folder. Files
+            ' removed from .minecraft since an earlier backup stay there. The source path assumes
+            ' the profile lives under C:\Users, while Desktop comes from the system setting.
+            My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft", Desktop & "\MCBackup", True)
+            ' MsgBox blocks the worker until dismissed, so the bar stays at 100 until then.
+            MsgBox("All data was successfully backed up.")
+            BackgroundWorker1.ReportProgress(P)
+            ' Restores the idle text set in the designer.
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            ' P is never reset anywhere else, so without this the next run would start above 0 and
+            ' push the bar past 100.
+            P = 0
+            BackgroundWorker1.ReportProgress(P)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Stages texture packs, saves, lastlogin, options.txt and servers.dat in HMCR, deletes
+    ''' .minecraft, then copies HMCR back. Each item is staged only if it exists.
+    ''' </summary>
+    Private Sub BackgroundWorker2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
+        If MessageBox.Show("This action will save all personal data but will delete any mods installed. Are you sure you wish to continue?", "Reset Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Creating needed files")
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            ' HMCR is never cleared, so items staged by an earlier reset that are gone from
+            ' .minecraft now are still restored.
+            My.Computer.FileSystem.CreateDirectory("C:\Users\" & Username & "\AppData\Roaming\HMCR")
+            Label1.Invoke(Sub() Label1.Text = "Backing up personal data..")
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            If My.Computer.FileSystem.DirectoryExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\texturepacks") Then
+                My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft\texturepacks", "C:\Users\" & Username & "\AppData\Roaming\HMCR\texturepacks", True)
+            End If
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            If My.Computer.FileSystem.DirectoryExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\saves") Then
+                My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft\saves", "C:\Users\" & Username & "\AppData\Roaming\HMCR\saves", True)
+            End If
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\lastlogin") Then
+                My.Computer.FileSystem.CopyFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\lastlogin", "C:\Users\" & Username & "\AppData\Roaming\HMCR\lastlogin", True)
+            End If
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\options.txt") Then
+                My.Computer.FileSystem.CopyFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\options.txt", "C:\Users\" & Username & "\AppData\Roaming\HMCR\options.txt", True)
+            End If
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\servers.dat") Then
+                My.Computer.FileSystem.CopyFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\servers.dat", "C:\Users\" & Username & "\AppData\Roaming\HMCR\servers.dat", True)
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Resetting .minecraft")
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            ' This delete must run only after every staging copy above. An exception in any copy
+            ' ends DoWork before reaching it. Everything not staged in HMCR, mods included, is
+            ' lost here.
+            If My.Computer.FileSystem.DirectoryExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft") Then
+                My.Computer.FileSystem.DeleteDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft", FileIO.DeleteDirectoryOption.DeleteAllContents)
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Restoring personal data")
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            ' Copies the whole HMCR tree. CopyDirectory creates .minecraft again, since it was
+            ' just deleted.
+            My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\HMCR", "C:\Users\" & Username & "\AppData\Roaming\.minecraft", True)
+            P = P + 1
+            BackgroundWorker2.ReportProgress(P)
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            MsgBox("Your Minecraft has been successfully reset. Launch Minecraft to re-download the newest essential files.")
+            P = 0
+            BackgroundWorker2.ReportProgress(P)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Rollback to 1.2.5: deletes bin\minecraft.jar and downloads the replacement. Workers 4 to 7
+    ''' repeat these steps with only the URL changed.
+    ''' </summary>
+    Private Sub BackgroundWorker3_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker3.DoWork
+        If MessageBox.Show("This action will roll back Minecraft to the selected version. Are you sure you want to do this?", "Rollback Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker3.ReportProgress(P)
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
+            P = P + 1
+            BackgroundWorker3.ReportProgress(P)
+            ' DownloadFile without the overwrite argument throws if the target file exists, so the
+            ' old jar is removed first. If the download then fails, no minecraft.jar is left in
+            ' bin.
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
+            P = P + 1
+            BackgroundWorker3.ReportProgress(P)
+            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.2.5%20Full/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            P = P + 1
+            BackgroundWorker3.ReportProgress(P)
+            MsgBox("Minecraft was successfully rolled back.")
+            ' Re-reports the same P after the dialog, so the bar still reads 100.
+            BackgroundWorker3.ReportProgress(P)
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            P = 0
+            BackgroundWorker3.ReportProgress(P)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same steps as BackgroundWorker3_DoWork, for 1.0.0 (Button4).
+    ''' </summary>
+    Private Sub BackgroundWorker4_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker4.DoWork
+        If MessageBox.Show("This action will roll back Minecraft to the selected version. Are you sure you want to do this?", "Rollback Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker4.ReportProgress(P)
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
+            P = P + 1
+            BackgroundWorker4.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
+            P = P + 1
+            BackgroundWorker4.ReportProgress(P)
+            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.0.0%20Full/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            P = P + 1
+            BackgroundWorker4.ReportProgress(P)
+            MsgBox("Minecraft was successfully rolled back.")
+            BackgroundWorker4.ReportProgress(P)
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            P = 0
+            BackgroundWorker4.ReportProgress(P)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same steps as BackgroundWorker3_DoWork, for 1.8.1 Beta (Button5).
+    ''' </summary>
+    Private Sub BackgroundWorker5_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker5.DoWork
+        If MessageBox.Show("This action will roll back Minecraft to the selected version. Are you sure you want to do this?", "Rollback Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker5.ReportProgress(P)
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
+            P = P + 1
+            BackgroundWorker5.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
+            P = P + 1
+            BackgroundWorker5.ReportProgress(P)
+            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.8.1%20Beta/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            P = P + 1
+            BackgroundWorker5.ReportProgress(P)
+            MsgBox("Minecraft was successfully rolled back.")
+            BackgroundWorker5.ReportProgress(P)
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            P = 0
+            BackgroundWorker5.ReportProgress(P)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same steps as BackgroundWorker3_DoWork, for 1.9 Pre 5 Beta (Button6).
+    ''' </summary>
+    Private Sub BackgroundWorker6_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker6.DoWork
+        If MessageBox.Show("This action will roll back Minecraft to the selected version. Are you sure you want to do this?", "Rollback Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker6.ReportProgress(P)
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
+            P = P + 1
+            BackgroundWorker6.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
+            P = P + 1
+            BackgroundWorker6.ReportProgress(P)
+            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.9%20Pre%205%20Beta/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            P = P + 1
+            BackgroundWorker6.ReportProgress(P)
+            MsgBox("Minecraft was successfully rolled back.")
+            BackgroundWorker6.ReportProgress(P)
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            P = 0
+            BackgroundWorker6.ReportProgress(P)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same steps as BackgroundWorker3_DoWork, for 1.7.3 Beta (Button7).
+    ''' </summary>
+    Private Sub BackgroundWorker7_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker7.DoWork
+        If MessageBox.Show("This action will roll back Minecraft to the selected version. Are you sure you want to do this?", "Rollback Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
+            Label1.Invoke(Sub() Label1.Text = "Checking for/stopping Minecraft")
+            P = P + 1
+            BackgroundWorker7.ReportProgress(P)
+            Dim Processes() As Process = Process.GetProcessesByName("javaw")
+            Dim Proc As Process
+            For Each Proc In Processes
+                Proc.Kill()
+            Next Proc
+            Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
+            P = P + 1
+            BackgroundWorker7.ReportProgress(P)
+            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            End If
+            Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
+            P = P + 1
+            BackgroundWorker7.ReportProgress(P)
+            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.7.3%20Beta/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            P = P + 1
+            BackgroundWorker7.ReportProgress(P)
+            MsgBox("Minecraft was successfully rolled back.")
+            BackgroundWorker7.ReportProgress(P)
+            Label1.Invoke(Sub() Label1.Text = "v2.0")
+            P = 0
+            BackgroundWorker7.ReportProgress(P)
+        End If
+    End Sub
+End Class
