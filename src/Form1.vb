@@ -1,6 +1,7 @@
 Public Class Form1
     Private Desktop As String = My.Computer.FileSystem.SpecialDirectories.Desktop
     Private Username As String = Environment.UserName()
+    Private AppData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     ''' <summary>
     ''' Step counter shared by all seven workers. Each ProgressChanged handler divides it by its own
     ''' step count, so two workers running at once mix their counts on the one bar.
@@ -105,9 +106,8 @@ Public Class Form1
             P = P + 1
             BackgroundWorker1.ReportProgress(P)
             ' Overwrite is True, so repeated backups merge into the same MCBackup folder. Files
-            ' removed from .minecraft since an earlier backup stay there. The source path assumes
-            ' the profile lives under C:\Users, while Desktop comes from the system setting.
-            My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft", Desktop & "\MCBackup", True)
+            ' removed from .minecraft since an earlier backup stay there.
+            My.Computer.FileSystem.CopyDirectory(AppData & "\.minecraft", Desktop & "\MCBackup", True)
             ' MsgBox blocks the worker until dismissed, so the bar stays at 100 until then.
             MsgBox("All data was successfully backed up.")
             BackgroundWorker1.ReportProgress(P)
@@ -139,34 +139,34 @@ Public Class Form1
             BackgroundWorker2.ReportProgress(P)
             ' HMCR is never cleared, so items staged by an earlier reset that are gone from
             ' .minecraft now are still restored.
-            My.Computer.FileSystem.CreateDirectory("C:\Users\" & Username & "\AppData\Roaming\HMCR")
+            My.Computer.FileSystem.CreateDirectory(AppData & "\HMCR")
             Label1.Invoke(Sub() Label1.Text = "Backing up personal data..")
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
-            If My.Computer.FileSystem.DirectoryExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\texturepacks") Then
-                My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft\texturepacks", "C:\Users\" & Username & "\AppData\Roaming\HMCR\texturepacks", True)
+            If My.Computer.FileSystem.DirectoryExists(AppData & "\.minecraft\texturepacks") Then
+                My.Computer.FileSystem.CopyDirectory(AppData & "\.minecraft\texturepacks", AppData & "\HMCR\texturepacks", True)
             End If
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
-            If My.Computer.FileSystem.DirectoryExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\saves") Then
-                My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft\saves", "C:\Users\" & Username & "\AppData\Roaming\HMCR\saves", True)
+            If My.Computer.FileSystem.DirectoryExists(AppData & "\.minecraft\saves") Then
+                My.Computer.FileSystem.CopyDirectory(AppData & "\.minecraft\saves", AppData & "\HMCR\saves", True)
             End If
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\lastlogin") Then
-                My.Computer.FileSystem.CopyFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\lastlogin", "C:\Users\" & Username & "\AppData\Roaming\HMCR\lastlogin", True)
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\lastlogin") Then
+                My.Computer.FileSystem.CopyFile(AppData & "\.minecraft\lastlogin", AppData & "\HMCR\lastlogin", True)
             End If
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\options.txt") Then
-                My.Computer.FileSystem.CopyFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\options.txt", "C:\Users\" & Username & "\AppData\Roaming\HMCR\options.txt", True)
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\options.txt") Then
+                My.Computer.FileSystem.CopyFile(AppData & "\.minecraft\options.txt", AppData & "\HMCR\options.txt", True)
             End If
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\servers.dat") Then
-                My.Computer.FileSystem.CopyFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\servers.dat", "C:\Users\" & Username & "\AppData\Roaming\HMCR\servers.dat", True)
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\servers.dat") Then
+                My.Computer.FileSystem.CopyFile(AppData & "\.minecraft\servers.dat", AppData & "\HMCR\servers.dat", True)
             End If
             Label1.Invoke(Sub() Label1.Text = "Resetting .minecraft")
             P = P + 1
@@ -174,8 +174,8 @@ Public Class Form1
             ' This delete must run only after every staging copy above. An exception in any copy
             ' ends DoWork before reaching it. Everything not staged in HMCR, mods included, is
             ' lost here.
-            If My.Computer.FileSystem.DirectoryExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft") Then
-                My.Computer.FileSystem.DeleteDirectory("C:\Users\" & Username & "\AppData\Roaming\.minecraft", FileIO.DeleteDirectoryOption.DeleteAllContents)
+            If My.Computer.FileSystem.DirectoryExists(AppData & "\.minecraft") Then
+                My.Computer.FileSystem.DeleteDirectory(AppData & "\.minecraft", FileIO.DeleteDirectoryOption.DeleteAllContents)
             End If
             Label1.Invoke(Sub() Label1.Text = "Restoring personal data")
             P = P + 1
@@ -184,7 +184,7 @@ Public Class Form1
             BackgroundWorker2.ReportProgress(P)
             ' Copies the whole HMCR tree. CopyDirectory creates .minecraft again, since it was
             ' just deleted.
-            My.Computer.FileSystem.CopyDirectory("C:\Users\" & Username & "\AppData\Roaming\HMCR", "C:\Users\" & Username & "\AppData\Roaming\.minecraft", True)
+            My.Computer.FileSystem.CopyDirectory(AppData & "\HMCR", AppData & "\.minecraft", True)
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
             Label1.Invoke(Sub() Label1.Text = "v2.0")
@@ -214,13 +214,13 @@ Public Class Form1
             ' DownloadFile without the overwrite argument throws if the target file exists, so the
             ' old jar is removed first. If the download then fails, no minecraft.jar is left in
             ' bin.
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker3.ReportProgress(P)
-            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.2.5%20Full/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.2.5%20Full/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
             P = P + 1
             BackgroundWorker3.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -248,13 +248,13 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker4.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker4.ReportProgress(P)
-            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.0.0%20Full/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.0.0%20Full/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
             P = P + 1
             BackgroundWorker4.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -281,13 +281,13 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker5.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker5.ReportProgress(P)
-            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.8.1%20Beta/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.8.1%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
             P = P + 1
             BackgroundWorker5.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -314,13 +314,13 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker6.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker6.ReportProgress(P)
-            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.9%20Pre%205%20Beta/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.9%20Pre%205%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
             P = P + 1
             BackgroundWorker6.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -347,13 +347,13 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker7.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile("C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker7.ReportProgress(P)
-            My.Computer.Network.DownloadFile("https://downloads.example/Projects/HMCR/Jar%20Files/1.7.3%20Beta/minecraft.jar", "C:\Users\" & Username & "\AppData\Roaming\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.7.3%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
             P = P + 1
             BackgroundWorker7.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
