@@ -4,44 +4,48 @@ Public Class Form1
     Private AppData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     ''' <summary>
     ''' Step counter shared by all seven workers. Each ProgressChanged handler divides it by its own
-    ''' step count, so two workers running at once mix their counts on the one bar.
+    ''' step count, so only one worker runs at a time.
     ''' </summary>
     Private P As Integer
     ''' <summary>
-    ''' RunWorkerAsync throws InvalidOperationException if this worker is still busy, so a second
-    ''' click before it finishes fails.
+    ''' True while any worker runs. A click then does nothing: RunWorkerAsync would throw for a busy
+    ''' worker, and two workers would mix their steps in P and push the bar past 100.
     ''' </summary>
+    Private Function Busy() As Boolean
+        Return BackgroundWorker1.IsBusy OrElse BackgroundWorker2.IsBusy OrElse BackgroundWorker3.IsBusy OrElse BackgroundWorker4.IsBusy OrElse BackgroundWorker5.IsBusy OrElse BackgroundWorker6.IsBusy OrElse BackgroundWorker7.IsBusy
+    End Function
+
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        BackgroundWorker1.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker1.RunWorkerAsync()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        BackgroundWorker2.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker2.RunWorkerAsync()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        BackgroundWorker3.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker3.RunWorkerAsync()
 
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        BackgroundWorker4.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker4.RunWorkerAsync()
 
 
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        BackgroundWorker5.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker5.RunWorkerAsync()
 
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        BackgroundWorker6.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker6.RunWorkerAsync()
 
     End Sub
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
-        BackgroundWorker7.RunWorkerAsync()
+        If Not Busy() Then BackgroundWorker7.RunWorkerAsync()
 
     End Sub
 
@@ -83,6 +87,19 @@ Public Class Form1
 
     Private Sub BackgroundWorker7_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorker7.ProgressChanged
         ProgressBar1.Invoke(Sub() ProgressBar1.Value = Convert.ToInt32((100 * P) / 4))
+    End Sub
+
+    ''' <summary>
+    ''' A worker that throws ends without its own message, so the error is shown here and the bar,
+    ''' the label and P go back to idle for the next run.
+    ''' </summary>
+    Private Sub BackgroundWorker_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted, BackgroundWorker2.RunWorkerCompleted, BackgroundWorker3.RunWorkerCompleted, BackgroundWorker4.RunWorkerCompleted, BackgroundWorker5.RunWorkerCompleted, BackgroundWorker6.RunWorkerCompleted, BackgroundWorker7.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            P = 0
+            ProgressBar1.Value = 0
+            Label1.Text = "v2.0"
+            MsgBox("The action failed: " & e.Error.Message)
+        End If
     End Sub
 
     ''' <summary>
@@ -137,8 +154,6 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Creating needed files")
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
-            ' HMCR is never cleared, so items staged by an earlier reset that are gone from
-            ' .minecraft now are still restored.
             My.Computer.FileSystem.CreateDirectory(AppData & "\HMCR")
             Label1.Invoke(Sub() Label1.Text = "Backing up personal data..")
             P = P + 1
@@ -185,6 +200,8 @@ Public Class Form1
             ' Copies the whole HMCR tree. CopyDirectory creates .minecraft again, since it was
             ' just deleted.
             My.Computer.FileSystem.CopyDirectory(AppData & "\HMCR", AppData & "\.minecraft", True)
+            ' HMCR is cleared once restored, so a later reset restores nothing that is gone by then.
+            My.Computer.FileSystem.DeleteDirectory(AppData & "\HMCR", FileIO.DeleteDirectoryOption.DeleteAllContents)
             P = P + 1
             BackgroundWorker2.ReportProgress(P)
             Label1.Invoke(Sub() Label1.Text = "v2.0")
@@ -195,8 +212,8 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Rollback to 1.2.5: deletes bin\minecraft.jar and downloads the replacement. Workers 4 to 7
-    ''' repeat these steps with only the URL changed.
+    ''' Rollback to 1.2.5: downloads the replacement and puts it in place of bin\minecraft.jar.
+    ''' Workers 4 to 7 repeat these steps with only the URL changed.
     ''' </summary>
     Private Sub BackgroundWorker3_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker3.DoWork
         If MessageBox.Show("This action will roll back Minecraft to the selected version. Are you sure you want to do this?", "Rollback Minecraft", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.No Then
@@ -211,16 +228,17 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker3.ReportProgress(P)
-            ' DownloadFile without the overwrite argument throws if the target file exists, so the
-            ' old jar is removed first. If the download then fails, no minecraft.jar is left in
-            ' bin.
-            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
+            ' DownloadFile without the overwrite argument throws if the target file exists, so a
+            ' part left by a failed download is removed first. The old jar is replaced only once the
+            ' download is complete.
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar.part") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar.part")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker3.ReportProgress(P)
-            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.2.5%20Full/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.2.5%20Full/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar.part")
+            My.Computer.FileSystem.MoveFile(AppData & "\.minecraft\bin\minecraft.jar.part", AppData & "\.minecraft\bin\minecraft.jar", True)
             P = P + 1
             BackgroundWorker3.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -248,13 +266,14 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker4.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar.part") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar.part")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker4.ReportProgress(P)
-            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.0.0%20Full/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.0.0%20Full/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar.part")
+            My.Computer.FileSystem.MoveFile(AppData & "\.minecraft\bin\minecraft.jar.part", AppData & "\.minecraft\bin\minecraft.jar", True)
             P = P + 1
             BackgroundWorker4.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -281,13 +300,14 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker5.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar.part") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar.part")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker5.ReportProgress(P)
-            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.8.1%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.8.1%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar.part")
+            My.Computer.FileSystem.MoveFile(AppData & "\.minecraft\bin\minecraft.jar.part", AppData & "\.minecraft\bin\minecraft.jar", True)
             P = P + 1
             BackgroundWorker5.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -314,13 +334,14 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker6.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar.part") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar.part")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker6.ReportProgress(P)
-            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.9%20Pre%205%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.9%20Pre%205%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar.part")
+            My.Computer.FileSystem.MoveFile(AppData & "\.minecraft\bin\minecraft.jar.part", AppData & "\.minecraft\bin\minecraft.jar", True)
             P = P + 1
             BackgroundWorker6.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")
@@ -347,13 +368,14 @@ Public Class Form1
             Label1.Invoke(Sub() Label1.Text = "Checking for minecraft.jar")
             P = P + 1
             BackgroundWorker7.ReportProgress(P)
-            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar") Then
-                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar")
+            If My.Computer.FileSystem.FileExists(AppData & "\.minecraft\bin\minecraft.jar.part") Then
+                My.Computer.FileSystem.DeleteFile(AppData & "\.minecraft\bin\minecraft.jar.part")
             End If
             Label1.Invoke(Sub() Label1.Text = "Downloading and installing files")
             P = P + 1
             BackgroundWorker7.ReportProgress(P)
-            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.7.3%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar")
+            My.Computer.Network.DownloadFile(My.Settings.DownloadServer & "/Projects/HMCR/Jar%20Files/1.7.3%20Beta/minecraft.jar", AppData & "\.minecraft\bin\minecraft.jar.part")
+            My.Computer.FileSystem.MoveFile(AppData & "\.minecraft\bin\minecraft.jar.part", AppData & "\.minecraft\bin\minecraft.jar", True)
             P = P + 1
             BackgroundWorker7.ReportProgress(P)
             MsgBox("Minecraft was successfully rolled back.")

@@ -66,7 +66,8 @@ Public Class FormTests
         Dim Javaw = Path.Combine(F.Root, "javaw")
         File.Copy("/bin/sleep", Javaw)
         Dim Game = Process.Start(Javaw, "60")
-        Run(F.Form.Button1, F.Form.BackgroundWorker1, "Backup Minecraft", True)
+        Run(F.Form.Button1, F.Form.BackgroundWorker1, "Backup Minecraft", True, F.Form.Button1, F.Form.Button2)
+        Assert.False(F.Form.BackgroundWorker2.IsBusy)
         Assert.True(Game.WaitForExit(5000))
         Assert.Equal(Tree(Minecraft), Tree(Path.Combine(Desktop, "MCBackup")))
     End Sub
@@ -120,6 +121,12 @@ Public Class FormTests
                 Run(Job.Item1, Job.Item2, "Rollback Minecraft", True)
                 Assert.Equal(File.ReadAllText(Path.Combine(Stubs, "downloads/Projects/HMCR/Jar Files", Job.Item3, "minecraft.jar")), File.ReadAllText(Path.Combine(Minecraft, "bin/minecraft.jar")))
             Next
+            Dim Kept = File.ReadAllText(Path.Combine(Minecraft, "bin/minecraft.jar"))
+            MIRITRA.My.MySettings.Default.Item("DownloadServer") = "http://127.0.0.1:" & Port & "/missing"
+            Run(F.Form.Button3, F.Form.BackgroundWorker3, "Rollback Minecraft", True)
+            Assert.Equal(Kept, File.ReadAllText(Path.Combine(Minecraft, "bin/minecraft.jar")))
+            Assert.Equal(0, F.Form.ProgressBar1.Value)
+            Assert.Equal("v2.0", F.Form.Label1.Text)
         Finally
             Server.Kill()
         End Try
@@ -154,11 +161,12 @@ Public Class FormTests
     End Function
 
     ''' <summary>
-    ''' Clicks a job's button, answers its question Yes (Return on the default button) or No (Tab,
-    ''' then Return), after Yes the message that ends the job, and waits for its worker to finish.
+    ''' Clicks a job's button, then the Meanwhile buttons while it runs, answers its question Yes
+    ''' (Return on the default button) or No (Tab, then Return), after Yes the message that ends the
+    ''' job, and waits for its worker to finish.
     ''' </summary>
-    Private Sub Run(Button As Button, Worker As ComponentModel.BackgroundWorker, Title As String, Yes As Boolean)
-        F.Form.Invoke(Sub() Button.PerformClick())
+    Private Sub Run(Button As Button, Worker As ComponentModel.BackgroundWorker, Title As String, Yes As Boolean, ParamArray Meanwhile() As Button)
+        F.Form.Invoke(Sub() Array.ForEach({Button}.Concat(Meanwhile).ToArray(), Sub(Clicked) Clicked.PerformClick()))
         If Yes Then
             Answer(Title, "Return")
             Answer("MIRITRA", "Return")
