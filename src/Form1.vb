@@ -130,8 +130,8 @@ Public Class Form1
             BackgroundWorker1.ReportProgress(P)
             ' Restores the idle text set in the designer.
             Label1.Invoke(Sub() Label1.Text = "v2.0")
-            ' P is never reset anywhere else, so without this the next run would start above 0 and
-            ' push the bar past 100.
+            ' P is reset elsewhere only after a failed run, so without this the next run would start
+            ' above 0 and push the bar past 100.
             P = 0
             BackgroundWorker1.ReportProgress(P)
         End If
