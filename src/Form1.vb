@@ -1,6 +1,5 @@
 Public Class Form1
     Private Desktop As String = My.Computer.FileSystem.SpecialDirectories.Desktop
-    Private Username As String = Environment.UserName()
     Private AppData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     ''' <summary>
     ''' Step counter shared by all seven workers. Each ProgressChanged handler divides it by its own
